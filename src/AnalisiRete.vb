@@ -14,6 +14,8 @@ Public Class AnalisiRete
         ' Together with equal MinimumSize and MaximumSize, this keeps the window from being
         ' resized.
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
+        ' Mono's TextBox brings its own ContextMenu, which would show instead of ContextMenu_TextArea.
+        Risultati.ContextMenu = Nothing
         LeggiFileConfig()
         IPConfig()
 
@@ -109,15 +111,13 @@ Public Class AnalisiRete
             Dim Host As IPInterfaceProperties = n.GetIPProperties()
             With Host
                 ' Visualizza l'indirizzo IP unicast dell'adattatore, se presente.
+                indirizzo_ip = "non pervenuto"
                 If .UnicastAddresses.Count > 0 Then
                     For i = 0 To .UnicastAddresses.Count - 1
-                        ' An address containing "." is taken as IPv4. Because the loop runs over
-                        ' all addresses, the last one decides the value, so a final IPv6 address
-                        ' gives "non pervenuto".
+                        ' An address containing "." is taken as IPv4; an adapter without one keeps
+                        ' "non pervenuto".
                         If (.UnicastAddresses(i).Address.ToString.IndexOf(".") <> -1) Then
                             indirizzo_ip = .UnicastAddresses(i).Address.ToString
-                        Else
-                            indirizzo_ip = "non pervenuto"
                         End If
 
                     Next
