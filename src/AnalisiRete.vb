@@ -189,6 +189,9 @@ Public Class AnalisiRete
 
             End If
 
+        Catch ex As Exception
+        End Try
+        Try
             '-----------------------------------------------------------------------
 
             path_string_read = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Classes\ed2k\DefaultIcon", _
@@ -209,6 +212,9 @@ Public Class AnalisiRete
 
             End If
             '----------------------------------------------------------------------
+        Catch ex As Exception
+        End Try
+        Try
 
             path_string_read = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\ed2k\DefaultIcon", _
                                        "", Nothing)
