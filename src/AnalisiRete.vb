@@ -71,11 +71,9 @@ Public Class AnalisiRete
         Dim gateway As String = ""
         Dim indirizzo_ip As String = ""
         Dim app As String
-        Dim data As New Date
-        data = Now
         ' output is rebuilt from a fresh timestamp on every call, so repeated refreshes do not
         ' accumulate text.
-        output = data.ToString
+        output = Now.ToString
 
         ' Recupera una matrice di oggetti NetworkInterface che seleziona
         ' la configurazione IP di rete corrente e intende rappresentare questo computer.
@@ -282,8 +280,7 @@ Public Class AnalisiRete
         If TypeOf My.User.CurrentPrincipal Is WindowsPrincipal Then
             Dim parts() As String = Split(My.User.Name, _
                 "\")
-            Dim username As String = parts(1)
-            Return username
+            Return parts(1)
         Else
             Return My.User.Name
         End If
